@@ -27,7 +27,7 @@ Public Class Form1
             minuteString = minute.ToString("d2")
             fileName = yearString & monthString & dayString & hourString & minuteString & "-00.png"
             ' Saved under the current directory, which need not be the program's folder.
-            localPath = Directory.GetCurrentDirectory & "\" & fileName
+            localPath = Directory.GetCurrentDirectory & Path.DirectorySeparatorChar & fileName
             time = New DateTime(time.Year, time.Month, time.Day, time.Hour, minute, 0)
             ' The download waits until 85 to 94 s past the slot start, since Next's upper bound is
             ' exclusive.
