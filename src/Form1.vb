@@ -38,8 +38,10 @@ Public Class Form1
                     remoteUrl = remoteUrl & fileName
                     Try
                         wc.DownloadFile(remoteUrl, localPath)
-                        'Set BackgroundImage
+                        'Set BackgroundImage, then release the previous one and its file
+                        Dim previousImage As Image = BackgroundImage
                         BackgroundImage = Image.FromFile(localPath)
+                        previousImage.Dispose()
                         ErrorInfo.Text = "ダウンロードしました。"
                         ' 最後のダウンロード（ダウンロードしようとした）時間+300sec(5min)
                         time = time.AddSeconds(300)

@@ -38,9 +38,12 @@ Public Class Form1Tests
         Dim name As String = WaitForSlotWindow().ToString("yyyyMMddHHmm") & "-00.png"
         SavePng(Path.Combine(served, name), 3, 2)
         Dim current As String = NewCurrentDirectory()
-        Using form As Form1 = ShowUntilTick()
+        Dim shown As New Form1()
+        Dim placeholder As Image = shown.BackgroundImage
+        Using form As Form1 = ShowUntilTick(shown)
             Assert.True(File.Exists(Path.Combine(current, name)))
             Assert.Equal(New Size(3, 2), form.BackgroundImage.Size)
+            Assert.Throws(Of ArgumentException)(Function() placeholder.Width)
             Assert.Equal("ダウンロードしました。", Status(form, "ErrorInfo"))
             Assert.StartsWith("Next download clock:", Status(form, "NextDwload"))
         End Using
@@ -51,7 +54,7 @@ Public Class Form1Tests
         Dim name As String = WaitForSlotWindow().ToString("yyyyMMddHHmm") & "-00.png"
         File.Delete(Path.Combine(served, name))
         Dim current As String = NewCurrentDirectory()
-        Using form As Form1 = ShowUntilTick()
+        Using form As Form1 = ShowUntilTick(New Form1())
             Assert.Equal("何らかのエラーが発生しました。orz", Status(form, "ErrorInfo"))
             Assert.False(File.Exists(Path.Combine(current, name)))
         End Using
@@ -64,7 +67,7 @@ Public Class Form1Tests
         SavePng(Path.Combine(served, name), 3, 2)
         SavePng(Path.Combine(NewCurrentDirectory(), name), 5, 5)
         Dim before As Byte() = File.ReadAllBytes(name)
-        Using form As Form1 = ShowUntilTick()
+        Using form As Form1 = ShowUntilTick(New Form1())
             Assert.Equal(before, File.ReadAllBytes(name))
             Assert.Equal("Error info.", Status(form, "ErrorInfo"))
             Dim text As String = Status(form, "NextDwload")
@@ -88,8 +91,7 @@ Public Class Form1Tests
         Loop
     End Function
 
-    Private Shared Function ShowUntilTick() As Form1
-        Dim form As New Form1()
+    Private Shared Function ShowUntilTick(form As Form1) As Form1
         form.Show()
         Dim deadline As DateTime = DateTime.Now.AddSeconds(15)
         Do While Not Status(form, "NextDwload").StartsWith("Next download clock:") AndAlso DateTime.Now < deadline
